@@ -19,7 +19,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 Module ModIB6201_Main
 
     Public gstrSQL As String
-    Public gstrPGMID As String
+    Public gstrPGMID As String = "IB6201"
     Public gstrName As String
     Public gstrVER As String
 
@@ -124,7 +124,7 @@ Module ModIB6201_Main
     ''' <summary>
     ''' When this connection is already open at load it is reused and is not closed on exit.
     ''' </summary>
-    Public mcnnMate As OracleConnection
+    Public mcnnMate As New OracleConnection
     ''' <summary>
     ''' These streams keep the input, OK and error files locked between reading and executing. The
     ''' flags below record which are open, so post-processing closes only those.
@@ -150,12 +150,12 @@ Module ModIB6201_Main
     ''' Slot 0 selects the staff lookup, 1 is the title, 2 to 20 are the CSV items, and 51 to 53 the
     ''' read, OK and error files.
     ''' </summary>
-    Public gudt項目Data() As 項目Data    '画面定義
-    Public gudt帳票ヘッダー項目Data() As 帳票ヘッダー項目 '帳票設定
+    Public gudt項目Data(53) As 項目Data    '画面定義
+    Public gudt帳票ヘッダー項目Data(2) As 帳票ヘッダー項目 '帳票設定
     Public gstrIB6201Title As String
     Public gstrPrinterNm As String
 
-    Public gudtCommandData() As CommandData   'コマンドライン定義
+    Public gudtCommandData(5) As CommandData   'コマンドライン定義
     Public gstrCommand As String
 
     ''' <summary>
@@ -184,5 +184,38 @@ Module ModIB6201_Main
     Public gintJAN_Co As Integer
     Public gintJAN_UCo As Integer
     Public gintJAN_ICo As Integer
+
+    Public Structure TitleData
+        Dim strName As String
+    End Structure
+
+    ''' <summary>
+    ''' One line of the layout file: Dummy (the folder for the file lines), name, Flag, col, Check,
+    ''' Num, Zero, Byte, Null.
+    ''' </summary>
+    Public Structure 項目Data
+        Dim strDummy As String
+        Dim strName As String
+        Dim intFlag As Integer
+        Dim intColam As Integer
+        Dim intCheck As Integer
+        Dim intNumeric As Integer
+        Dim intZero As Integer
+        Dim intByte As Integer
+        Dim intNULL As Integer
+    End Structure
+
+    Public Structure 帳票ヘッダー項目
+        Dim mstrHeaderNm1, mstrHeaderNm2, mstrHeaderNm3, mstrHeaderNm4, mstrHeaderNm5 As String
+        Dim mstrHeaderNm6, mstrHeaderNm7, mstrHeaderNm8, mstrHeaderNm9, mstrHeaderNm10 As String
+        Dim mstrHeaderNm11, mstrHeaderNm12, mstrHeaderNm13, mstrHeaderNm14, mstrHeaderNm15 As String
+        Dim mstrHeaderNm16, mstrHeaderNm17, mstrHeaderNm18, mstrHeaderNm19, mstrHeaderNm20 As String
+        Dim mstrHeaderNm21, mstrHeaderNm22, mstrHeaderNm23, mstrHeaderNm24, mstrHeaderNm25 As String
+        Dim mstrHeaderNm26, mstrHeaderNm27, mstrHeaderNm28, mstrHeaderNm29, mstrHeaderNm30 As String
+    End Structure
+
+    Public Structure CommandData
+        Dim mstrConnand As String
+    End Structure
 
 End Module

@@ -167,6 +167,7 @@ Public Class mFrmIB6201
         gintIni会社 = gobjCommDB.Xml初期設定.Xml会社
         gintIni店舗 = gobjCommDB.Xml初期設定.Xml店舗
         gstrIni名称 = gobjCommDB.Xml初期設定.Xml名称
+        gstrName = gstrIni名称
         gintIni端末 = gobjCommDB.Xml初期設定.Xml端末
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者
@@ -380,25 +381,22 @@ Public Class mFrmIB6201
 
         SubDataTable_set()
 
-        ' Auto run executes only when at least one row is valid, and post-processes only when
-        ' every write succeeded; otherwise the input file is kept and the failure is logged.
+        ' Auto run executes only when at least one row is valid; a failed write is logged, and its
+        ' row goes to the error file with the other errors.
         If gblnAutoRun Then
             gobjCommDB.psbログ出力("自動実行開始しました。")
             If FncCSV読込処理() Then
                 If gintOK_Co > 0 Then
-                    If Fnc実行処理() Then
-
-                        FncCSV後処理()
-
-                    Else
+                    If Not Fnc実行処理() Then
                         gobjCommDB.psbログ出力ERR_LOG(gstrPGMID, "更新処理に失敗しました。")
                     End If
+                    FncCSV後処理()
                 Else
                     gobjCommDB.psbログ出力ERR_LOG(gstrPGMID, "更新データーはありませんでした。")
                 End If
             End If
-            Me.Close()
             gobjCommDB.psbログ出力("自動実行終了しました。")
+            Me.Close()
         End If
 
     End Sub
@@ -557,13 +555,9 @@ Public Class mFrmIB6201
                 End If
 
             Case 12               ' 実行処理
-                ' Post-processing runs only when every row was written; otherwise the files stay
-                ' locked and the input is not deleted.
-                If Fnc実行処理() Then
-
-                    FncCSV後処理()
-
-                End If
+                ' A row the database refused is S and goes to the error file with the other errors.
+                Fnc実行処理()
+                FncCSV後処理()
                 Exit Sub
             Case 13        ' Shift+F1
                 mblnChk_Cancel = True
@@ -1061,7 +1055,7 @@ CULC_END:
 
     ''' <summary>
     ''' Splits the input file into the OK and error files by the result of each row, then deletes
-    ''' the input. It is called only after every write succeeded.
+    ''' the input. It is called after the writes, a refused row being S.
     ''' </summary>
     Private Function FncCSV後処理() As Boolean
         Dim fsInfo As FileInfo
@@ -2955,5 +2949,41 @@ DKWK:
         CntFP.mcntFPintPbar(1) = 0
         CntFP.cntsubFP_Disp(6)
 
+    End Sub
+
+    ''' <summary>
+    ''' Cuts strData to at most intByte Shift_JIS bytes without splitting a character.
+    ''' </summary>
+    Private Function Fncバイトカット(ByVal strData As String, ByVal intByte As Integer) As String
+        Dim intLen As Integer
+
+        intLen = strData.Length
+        Do While Shift_JIS.GetByteCount(strData.Substring(0, intLen)) > intByte
+            intLen = intLen - 1
+        Loop
+
+        Return strData.Substring(0, intLen)
+    End Function
+
+    ''' <summary>
+    ''' Deletes the OK files (name_yyyyMMdd.csv) in the OK folder whose day lies more than the OK
+    ''' line's Flag days before today; other files stay.
+    ''' </summary>
+    Private Sub SubOK_FIle_Delete()
+        Dim strFile As String
+        Dim datDay As Date
+
+        If Not Directory.Exists(gudt項目Data(52).strDummy) Then
+            Exit Sub
+        End If
+
+        For Each strFile In Directory.GetFiles(gudt項目Data(52).strDummy, gudt項目Data(52).strName & "_*.csv")
+            If Date.TryParseExact(Path.GetFileNameWithoutExtension(strFile).Substring(gudt項目Data(52).strName.Length + 1),
+                                  "yyyyMMdd", Nothing, Globalization.DateTimeStyles.None, datDay) Then
+                If datDay < Today.AddDays(-gudt項目Data(52).intFlag) Then
+                    File.Delete(strFile)
+                End If
+            End If
+        Next
     End Sub
 End Class
