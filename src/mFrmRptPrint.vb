@@ -6,27 +6,28 @@ Imports PdfSharp.Drawing
 ''' <summary>
 ''' The error list of gdtbDATA (rows whose ERR is not O). gintPrintType 1 previews it in this form,
 ''' 2 prints it and closes, 3 writes it as a PDF to gobjCommDB.mstrCSV_Write_File_Name and closes.
-''' One PrintPage routine draws every page, for the preview, the printer and the PDF alike.
+''' One routine draws every page as an A4 image, for the preview, the printer and the PDF alike.
 ''' </summary>
 Public Class mFrmRptPrint
     Inherits Form
 
-    ' Units are 1/100 inch, as a printer's Graphics uses them.
+    ' The layout is in 1/100 inch.
     Private Const mintLEFT As Integer = 50
     Private Const mintTOP As Integer = 50
     Private Const mintLINE_H As Integer = 18
     Private Const mintPAGE_LINES As Integer = 50
-    ' A4 in 1/100 inch, and the PDF's image resolution.
+    ' A4 in 1/100 inch, and the resolution of the page images.
     Private Const mintA4_W As Integer = 827
     Private Const mintA4_H As Integer = 1169
-    Private Const mintPDF_DPI As Integer = 150
+    Private Const mintDPI As Integer = 200
 
     ' Column widths: 行, 店舗ｺｰﾄﾞ, JANコード, 商品名, ｴﾗｰ場所, エラー内容
-    Private ReadOnly mintColW() As Integer = {50, 70, 120, 220, 110, 157}
+    Private ReadOnly mintColW() As Integer = {40, 60, 110, 260, 100, 157}
 
     ' "MS UI Gothic" does not reach a Japanese font under Mono's libgdiplus; IPAGothic does.
     Private ReadOnly mfntTitle As New Font("IPAGothic", 14, FontStyle.Bold)
     Private ReadOnly mfntBody As New Font("IPAGothic", 9)
+    Private ReadOnly mfmtCol As New StringFormat(StringFormatFlags.LineLimit)
 
     Private WithEvents mDoc As New PrintDocument
     Private WithEvents mPreview As New PrintPreviewControl
@@ -137,12 +138,37 @@ Public Class mFrmRptPrint
         mintPage = 0
     End Sub
 
-    ''' <summary>
-    ''' Draws one page: the title, date and page number, the column heads of header A, then up to
-    ''' mintPAGE_LINES error rows.
-    ''' </summary>
     Private Sub mDoc_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles mDoc.PrintPage
-        Dim g As Graphics = e.Graphics
+        Dim blnMore As Boolean
+
+        Using bmp As Bitmap = fncPage_Image(blnMore)
+            e.Graphics.DrawImage(bmp, 0, 0, mintA4_W, mintA4_H)
+        End Using
+        e.HasMorePages = blnMore
+    End Sub
+
+    ''' <summary>
+    ''' The next page as an A4 image; blnMore tells whether rows are left for another page. The
+    ''' printer gets the page as an image too: Mono's printer Graphics places text in points but
+    ''' lines and images in 1/100 inch.
+    ''' </summary>
+    Private Function fncPage_Image(ByRef blnMore As Boolean) As Bitmap
+        Dim bmp As New Bitmap(mintA4_W * mintDPI \ 100, mintA4_H * mintDPI \ 100)
+
+        ' The bitmap keeps 96 dpi, so its fonts grow with the transform as the units do.
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            g.ScaleTransform(mintDPI / 100, mintDPI / 100)
+            blnMore = fncPage_Draw(g)
+        End Using
+        Return bmp
+    End Function
+
+    ''' <summary>
+    ''' Draws one page in 1/100 inch: the title, date and page number, the column heads of header
+    ''' A, then up to mintPAGE_LINES error rows. Returns True while rows are left.
+    ''' </summary>
+    Private Function fncPage_Draw(ByVal g As Graphics) As Boolean
         Dim intY As Integer
         Dim intI As Integer
         Dim strCol() As String
@@ -150,7 +176,7 @@ Public Class mFrmRptPrint
 
         mintPage += 1
         g.DrawString(gHeaderTitle & " エラーリスト", mfntTitle, Brushes.Black, mintLEFT, mintTOP)
-        g.DrawString(Today.ToString("yyyy/MM/dd") & "   " & mintPage & " 頁", mfntBody, Brushes.Black, mintLEFT + 560, mintTOP + 8)
+        g.DrawString(Today.ToString("yyyy/MM/dd") & "   " & mintPage & " 頁", mfntBody, Brushes.Black, mintLEFT + 580, mintTOP + 8)
         intY = mintTOP + 50
 
         With gudt帳票ヘッダー項目Data(1)
@@ -170,50 +196,43 @@ Public Class mFrmRptPrint
             mintRow += 1
         Next
 
-        e.HasMorePages = mintRow < mlstRows.Count
-    End Sub
+        Return mintRow < mlstRows.Count
+    End Function
 
+    ''' <summary>
+    ''' One line of six columns; a text longer than its column is cut at the column's edge.
+    ''' </summary>
     Private Sub subLine_Draw(ByVal g As Graphics, ByVal intY As Integer, ByVal strCol() As String)
         Dim intX As Integer = mintLEFT
         Dim intI As Integer
 
         For intI = 0 To strCol.GetUpperBound(0)
-            g.DrawString(strCol(intI), mfntBody, Brushes.Black, New RectangleF(intX, intY, mintColW(intI) - 4, mintLINE_H))
+            g.DrawString(strCol(intI), mfntBody, Brushes.Black, New RectangleF(intX, intY, mintColW(intI) - 4, mintLINE_H), mfmtCol)
             intX += mintColW(intI)
         Next
     End Sub
 
     ''' <summary>
-    ''' Draws each page onto an A4 bitmap through the same PrintPage routine and puts the images,
-    ''' one a page, into a PDF file.
+    ''' Puts the page images, one a page, into a PDF file.
     ''' </summary>
     Private Sub subPDF_Write(ByVal strFile As String)
         Dim pdf As New PdfDocument
-        Dim rect As New Rectangle(0, 0, mintA4_W, mintA4_H)
-        Dim e As PrintPageEventArgs
+        Dim page As PdfPage
+        Dim blnMore As Boolean
 
         mDoc_BeginPrint(mDoc, Nothing)
         Do
-            Using bmp As New Bitmap(mintA4_W * mintPDF_DPI \ 100, mintA4_H * mintPDF_DPI \ 100)
-                Using g As Graphics = Graphics.FromImage(bmp)
-                    g.Clear(Color.White)
-                    ' The bitmap keeps 96 dpi, as the preview's pages do, so fonts and units scale alike.
-                    g.ScaleTransform(mintPDF_DPI / 100, mintPDF_DPI / 100)
-                    e = New PrintPageEventArgs(g, rect, rect, Nothing)
-                    mDoc_PrintPage(mDoc, e)
-                End Using
-                Using ms As New MemoryStream
-                    bmp.Save(ms, Imaging.ImageFormat.Png)
-                    ms.Position = 0
-                    Dim page As PdfPage = pdf.AddPage
-                    page.Width = XUnit.FromInch(mintA4_W / 100)
-                    page.Height = XUnit.FromInch(mintA4_H / 100)
-                    Using xg As XGraphics = XGraphics.FromPdfPage(page)
-                        xg.DrawImage(XImage.FromStream(ms), 0, 0, page.Width.Point, page.Height.Point)
-                    End Using
+            Using bmp As Bitmap = fncPage_Image(blnMore), ms As New MemoryStream
+                bmp.Save(ms, Imaging.ImageFormat.Png)
+                ms.Position = 0
+                page = pdf.AddPage
+                page.Width = XUnit.FromInch(mintA4_W / 100)
+                page.Height = XUnit.FromInch(mintA4_H / 100)
+                Using xg As XGraphics = XGraphics.FromPdfPage(page)
+                    xg.DrawImage(XImage.FromStream(ms), 0, 0, page.Width.Point, page.Height.Point)
                 End Using
             End Using
-        Loop While e.HasMorePages
+        Loop While blnMore
         pdf.Save(strFile)
     End Sub
 
