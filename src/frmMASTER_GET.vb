@@ -59,10 +59,14 @@ Namespace frmMASTER_GET
 
             mblnOutFlag = False
             cmd.Parameters.AddWithValue("KAISYA", mintInKaisya)
-            cmd.Parameters.AddWithValue("FROM1", mlngInCond1_From)
-            cmd.Parameters.AddWithValue("TO1", mlngInCond1_To)
-            cmd.Parameters.AddWithValue("FROM2", mlngInCond2_From)
-            cmd.Parameters.AddWithValue("TO2", mlngInCond2_To)
+            If mblnInCond1_Flag Then
+                cmd.Parameters.AddWithValue("FROM1", mlngInCond1_From)
+                cmd.Parameters.AddWithValue("TO1", mlngInCond1_To)
+            End If
+            If mblnInCond2_Flag Then
+                cmd.Parameters.AddWithValue("FROM2", mlngInCond2_From)
+                cmd.Parameters.AddWithValue("TO2", mlngInCond2_To)
+            End If
             Call New OracleDataAdapter(cmd).Fill(dtb)
 
             lvwMaster.Items.Clear()

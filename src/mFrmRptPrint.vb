@@ -59,6 +59,7 @@ Public Class mFrmRptPrint
         pnl.Controls.AddRange(New Control() {mbtnClose, mbtnPrev, mbtnNext})
 
         mPreview.Dock = DockStyle.Fill
+        mPreview.Zoom = 1
         Me.Controls.Add(mPreview)
         Me.Controls.Add(pnl)
         Me.CancelButton = mbtnClose
