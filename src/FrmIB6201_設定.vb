@@ -15,7 +15,7 @@ Public Class FrmIB6201_設定
 
     Friend WithEvents dgvXml As New DataGridView
     Friend WithEvents btnOK As New Button
-    Friend WithEvents btnCancel As New Button
+    Friend btnCancel As New Button
 
     Dim mstrXml画面定義_File As String
     ' Held boxed, so the field writes in btnOK_Click land in the value that is serialized.
@@ -99,10 +99,6 @@ Public Class FrmIB6201_設定
 
         Me.Close()
 
-    End Sub
-
-    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
-        Me.Close()
     End Sub
 
 End Class
