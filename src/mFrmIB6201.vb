@@ -381,16 +381,19 @@ Public Class mFrmIB6201
 
         SubDataTable_set()
 
-        ' Auto run executes only when at least one row is valid; a failed write is logged, and its
-        ' row goes to the error file with the other errors.
+        ' Auto run executes only when at least one row is valid, and post-processes only when
+        ' every write succeeded; otherwise the input file is kept and the failure is logged.
         If gblnAutoRun Then
             gobjCommDB.psbログ出力("自動実行開始しました。")
             If FncCSV読込処理() Then
                 If gintOK_Co > 0 Then
-                    If Not Fnc実行処理() Then
+                    If Fnc実行処理() Then
+
+                        FncCSV後処理()
+
+                    Else
                         gobjCommDB.psbログ出力ERR_LOG(gstrPGMID, "更新処理に失敗しました。")
                     End If
-                    FncCSV後処理()
                 Else
                     gobjCommDB.psbログ出力ERR_LOG(gstrPGMID, "更新データーはありませんでした。")
                 End If
@@ -555,9 +558,13 @@ Public Class mFrmIB6201
                 End If
 
             Case 12               ' 実行処理
-                ' A row the database refused is S and goes to the error file with the other errors.
-                Fnc実行処理()
-                FncCSV後処理()
+                ' Post-processing runs only when every row was written; otherwise the files stay
+                ' locked and the input is not deleted.
+                If Fnc実行処理() Then
+
+                    FncCSV後処理()
+
+                End If
                 Exit Sub
             Case 13        ' Shift+F1
                 mblnChk_Cancel = True
@@ -1055,7 +1062,7 @@ CULC_END:
 
     ''' <summary>
     ''' Splits the input file into the OK and error files by the result of each row, then deletes
-    ''' the input. It is called after the writes, a refused row being S.
+    ''' the input. It is called only after every write succeeded.
     ''' </summary>
     Private Function FncCSV後処理() As Boolean
         Dim fsInfo As FileInfo
