@@ -75,6 +75,10 @@ Public Class mFrmRptPrint
 
     Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         Select Case gintPrintType
+            Case 1
+                ' Draws the pages now, before the form takes the keys: the status dialog that the
+                ' preview shows while it draws would otherwise keep them after it hides.
+                mPreview.Refresh()
             Case 2
                 If gstrPrinterNm <> "" Then
                     mDoc.PrinterSettings.PrinterName = gstrPrinterNm

@@ -52,9 +52,14 @@ Friend Module TestApp
 
     ''' <summary>Presses a key as the keyboard does: through the form's KeyDown.</summary>
     Friend Sub Press(ByVal frm As Form, ByVal key As Keys)
+        PressInDialog(frm, key)
+        Pump()
+    End Sub
+
+    ''' <summary>Presses a key without pumping, as a dialog's answer must.</summary>
+    Friend Sub PressInDialog(ByVal frm As Form, ByVal key As Keys)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
             Invoke(frm, {New KeyEventArgs(key)})
-        Pump()
     End Sub
 
     ''' <summary>
