@@ -233,6 +233,9 @@ Public Class mFrmIB6201
         ' Must run before the lines below, which read the title and the file slots 51 to 53 that
         ' it fills.
         subXml_画面定義_Read()
+        ' A layout that could not be read has closed the form, and FormClosed has cleared the
+        ' common objects that the lines below use.
+        If gobjCommDB Is Nothing Then Exit Sub
 
         ' ヘッダー設定
         gHeaderTitle = gudt項目Data(1).strName
@@ -1062,12 +1065,13 @@ CULC_END:
 
     ''' <summary>
     ''' Splits the input file into the OK and error files by the result of each row, then deletes
-    ''' the input. It is called only after every write succeeded.
+    ''' the input when every line was written. It is called only after every write succeeded.
     ''' </summary>
     Private Function FncCSV後処理() As Boolean
         Dim fsInfo As FileInfo
         Dim strData As String
         Dim intI As Integer
+        Dim blnNext As Boolean
 
         Dim Sr_READ As StreamReader
 
@@ -1097,6 +1101,7 @@ CULC_END:
         End If
 
         Sr_READ = New StreamReader(gstrReadFile, Encoding.Default)
+        blnNext = True
 
         ' The header line gets index 0, which no LINE key has, so it goes to neither file; data
         ' line n matches LINE n because both count from 1 after the header.
@@ -1121,7 +1126,7 @@ CULC_END:
                     ' every line to send that line to the OK or the error file.
                     gobjCommDB.mstrCSV_Write_File_Name = gstrOKFile
 
-                    gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData)
+                    blnNext = gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData) And blnNext
 
                 Else
                     ' An error line is prefixed with the failing column name and the error code.
@@ -1129,21 +1134,23 @@ CULC_END:
 
                     gobjCommDB.mstrCSV_Write_File_Name = gstrNGFile
 
-                    gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData)
+                    blnNext = gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData) And blnNext
                 End If
             End If
 
         Loop
         Sr_READ.Close()
         fsInfo = New FileInfo(gstrReadFile)
-        ' The input is deleted only after every line has been copied out to the result files.
-        fsInfo.Delete()
+        ' The input is deleted only when every line has been copied out to the result files; a
+        ' line that could not be written keeps it.
+        If blnNext Then fsInfo.Delete()
         CntFP.mcntFPstrMsg = ""
         CntFP.cntsubFP_Disp(5)
-        ' Execute stays off afterwards; the rows it would write went away with the input file.
+        ' Execute stays off afterwards, so the rows are not written twice.
         Fkey(12) = False
         subFkey_Function()
 
+        Return blnNext
     End Function
 
 #End Region
@@ -1254,6 +1261,13 @@ CULC_END:
                 End Try
             End If
 
+        End If
+
+        ' A failed check releases the files it locked, or the next read would find them in use by
+        ' this program.
+        If Not blnNext Then
+            If gblnRead_File_Lock Then Fs_READ.Close()
+            If gblnOK_File_Lock Then Fs_OK.Close()
         End If
 
         If blnNext Then
@@ -2485,16 +2499,16 @@ DKWK:
         NewRow = gdtbDATA.Columns("SYOHN")
         NewRow.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("IBDBNRI", GetType(Integer))
+        NewRow = gdtbDATA.Columns.Add("IBDBNRI", GetType(String))
         NewRow = gdtbDATA.Columns("IBDBNRI")
         NewRow.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("IBBUNRI", GetType(Integer))
+        NewRow = gdtbDATA.Columns.Add("IBBUNRI", GetType(String))
         NewRow = gdtbDATA.Columns("IBBUNRI")
         NewRow.DefaultValue = 0
 
 
-        NewRow = gdtbDATA.Columns.Add("DBNRI", GetType(Integer))
+        NewRow = gdtbDATA.Columns.Add("DBNRI", GetType(String))
         NewRow = gdtbDATA.Columns("DBNRI")
         NewRow.DefaultValue = 0
 
@@ -2547,7 +2561,7 @@ DKWK:
         NewRow = gdtbDATA.Columns("DKINS")
         NewRow.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("TANTO", GetType(Integer))
+        NewRow = gdtbDATA.Columns.Add("TANTO", GetType(String))
         NewRow = gdtbDATA.Columns("TANTO")
         NewRow.DefaultValue = 0
 

@@ -52,6 +52,21 @@ Public Class RunTests
     End Sub
 
     <Fact>
+    Public Sub F12_keeps_the_input_when_the_OK_file_cannot_be_written()
+        Dim strDir = UseFolders()
+        Directory.Delete(Path.Combine(strDir, "CSV_OK"))
+        WriteInput(strDir, Line("1", "4901234567894", "正常フォルダーなし"))
+        Dim frm = StartForm()
+        Press(frm, Keys.F10)
+
+        Press(frm, Keys.F12)
+
+        Assert.Equal("正常フォルダーなし", Scalar("SELECT NM FROM SYOHN WHERE CD = 4901234567894"))
+        Assert.True(File.Exists(Path.Combine(strDir, "CSV", "GoodsData.csv")))
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub Unattended_run_reads_writes_splits_logs_and_closes()
         Dim strDir = UseFolders()
         WriteInput(strDir, Line("1", NewJan(), "新しい商品"), Line("1", "4901234567894", "変更後の商品名"))

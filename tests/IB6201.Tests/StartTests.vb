@@ -21,6 +21,28 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub A_layout_that_cannot_be_read_shows_its_message_and_closes_the_form()
+        UseFolders()
+        Dim bytLayout = File.ReadAllBytes(LayoutFile)
+        File.WriteAllText(LayoutFile, "<XmlData><Xml名称>", ShiftJIS)
+        Dim strMsg As String = Nothing
+        Answer(Function(f)
+                   If TypeOf f Is mFrmIB6201 Then Return False
+                   strMsg = f.Text
+                   f.Close()
+                   Return True
+               End Function)
+        Try
+            Dim frm = StartForm()
+
+            Assert.Equal("IB6201", strMsg)
+            Assert.True(frm.IsDisposed)
+        Finally
+            File.WriteAllBytes(LayoutFile, bytLayout)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub A_key_that_is_off_does_nothing_and_the_Shift_row_opens_the_settings()
         Dim frm = StartForm()
         Dim blnSettings As Boolean
