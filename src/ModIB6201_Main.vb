@@ -35,7 +35,7 @@ Module ModIB6201_Main
     Public gintIni端末 As Integer         '弊社コンピューター
     Public gstrIni端末名称 As String      'コンピューター名称
     Public glngIni担当者 As Long          '担当者ID
-    Public gintInt複数起動 As Integer    '複数起動フラグ
+    Public gintIni複数起動 As Integer    '複数起動フラグ
     Public gstrIniオラクル As String      'オラクル接続
     Public gstrIniCSV_READ_PATH As String 'オーダーCSVファイル読込パス
     Public gstrIniCSV_READ_PATHLast As String '前回オーダーCSVファイル読込パス
@@ -215,7 +215,7 @@ Module ModIB6201_Main
     End Structure
 
     Public Structure CommandData
-        Dim mstrConnand As String
+        Dim mstrCommand As String
     End Structure
 
 End Module

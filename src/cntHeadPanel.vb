@@ -1,4 +1,4 @@
-Namespace cntHaedPanel
+Namespace cntHeadPanel
 
     ''' <summary>
     ''' The header of a screen: the title large, the program name and version, and the store,

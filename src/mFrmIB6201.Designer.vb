@@ -21,7 +21,7 @@ Partial Class mFrmIB6201
     Private Sub InitializeComponent()
         Me.CntFP = New cntFkeyPanel.cntFkeyPanel
         Me.lblMemo1 = New System.Windows.Forms.Label
-        Me.CntHP = New cntHaedPanel.cntHeadPanel
+        Me.CntHP = New cntHeadPanel.cntHeadPanel
         Me.lbl処理区分 = New System.Windows.Forms.Label
         Me.txtRead_File = New System.Windows.Forms.TextBox
         Me.Label2 = New System.Windows.Forms.Label
@@ -36,7 +36,7 @@ Partial Class mFrmIB6201
         Me.Label5 = New System.Windows.Forms.Label
         Me.Label8 = New System.Windows.Forms.Label
         Me.txtNG_File = New System.Windows.Forms.TextBox
-        Me.lblERR_Nemo = New System.Windows.Forms.Label
+        Me.lblERR_Memo = New System.Windows.Forms.Label
         Me.txtOK_File = New System.Windows.Forms.TextBox
         Me.SuspendLayout()
         '
@@ -229,16 +229,16 @@ Partial Class mFrmIB6201
         Me.txtNG_File.Size = New System.Drawing.Size(960, 26)
         Me.txtNG_File.TabIndex = 24
         '
-        'lblERR_Nemo
+        'lblERR_Memo
         '
-        Me.lblERR_Nemo.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.lblERR_Nemo.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.lblERR_Nemo.Location = New System.Drawing.Point(492, 276)
-        Me.lblERR_Nemo.Name = "lblERR_Nemo"
-        Me.lblERR_Nemo.Size = New System.Drawing.Size(496, 28)
-        Me.lblERR_Nemo.TabIndex = 26
-        Me.lblERR_Nemo.Text = "エラーデーターがあります。確認してください。"
-        Me.lblERR_Nemo.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.lblERR_Memo.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.lblERR_Memo.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.lblERR_Memo.Location = New System.Drawing.Point(492, 276)
+        Me.lblERR_Memo.Name = "lblERR_Memo"
+        Me.lblERR_Memo.Size = New System.Drawing.Size(496, 28)
+        Me.lblERR_Memo.TabIndex = 26
+        Me.lblERR_Memo.Text = "エラーデーターがあります。確認してください。"
+        Me.lblERR_Memo.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'txtOK_File
         '
@@ -260,7 +260,7 @@ Partial Class mFrmIB6201
         Me.ClientSize = New System.Drawing.Size(1013, 713)
         Me.ControlBox = False
         Me.Controls.Add(Me.txtOK_File)
-        Me.Controls.Add(Me.lblERR_Nemo)
+        Me.Controls.Add(Me.lblERR_Memo)
         Me.Controls.Add(Me.Label8)
         Me.Controls.Add(Me.txtNG_File)
         Me.Controls.Add(Me.Label5)
@@ -290,7 +290,7 @@ Partial Class mFrmIB6201
     End Sub
     Friend WithEvents CntFP As cntFkeyPanel.cntFkeyPanel
     Friend WithEvents lblMemo1 As System.Windows.Forms.Label
-    Friend WithEvents CntHP As cntHaedPanel.cntHeadPanel
+    Friend WithEvents CntHP As cntHeadPanel.cntHeadPanel
     Friend WithEvents lbl処理区分 As System.Windows.Forms.Label
     Friend WithEvents txtRead_File As System.Windows.Forms.TextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
@@ -305,7 +305,7 @@ Partial Class mFrmIB6201
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents txtNG_File As System.Windows.Forms.TextBox
-    Friend WithEvents lblERR_Nemo As System.Windows.Forms.Label
+    Friend WithEvents lblERR_Memo As System.Windows.Forms.Label
     Friend WithEvents txtOK_File As System.Windows.Forms.TextBox
 
 

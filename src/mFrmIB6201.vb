@@ -171,7 +171,7 @@ Public Class mFrmIB6201
         gintIni端末 = gobjCommDB.Xml初期設定.Xml端末
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者
-        gintInt複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
+        gintIni複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
         gstrIniCSV_READ_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
@@ -576,9 +576,9 @@ Public Class mFrmIB6201
 
             Case 17
                 ' 設定
-                Dim FrmAIN1 As New FrmIB6201_設定
-                FrmAIN1.ShowDialog()
-                FrmAIN1 = Nothing
+                Dim Frm設定 As New FrmIB6201_設定
+                Frm設定.ShowDialog()
+                Frm設定 = Nothing
 
                 '
 
@@ -668,27 +668,27 @@ Public Class mFrmIB6201
         mblnERR_On = True
 
         If mblnChk_Cancel = False Then
-            Dim intTanto As Long
+            Dim lngTanto As Long
             Dim blnBRET As Boolean
 
-            intTanto = CntHP.mcntHP_NAME(8)
+            lngTanto = CntHP.mcntHP_NAME(8)
             gobjTanto.mintKAISYA = gintIni会社
 
-            gobjTanto.mlngCD = intTanto
+            gobjTanto.mlngCD = lngTanto
 
             blnBRET = gobjTanto.fncTANTO_Check()
 
             If blnBRET = True Then
                 If blnCheck = False Then
-                    subTANTO_OK(intTanto)
+                    subTANTO_OK(lngTanto)
                 Else
                     If gobjTanto.mintPassWord = 0 Then
-                        subTANTO_OK(intTanto)
+                        subTANTO_OK(lngTanto)
                     Else
 
                         gobjPassWord.ShowDialog()
                         If gobjTanto.mintPassWord = gobjPassWord.mintPassWord Then
-                            subTANTO_OK(intTanto)
+                            subTANTO_OK(lngTanto)
                         Else
                             MsgBox("パスワードが違います。担当者入力できません", Microsoft.VisualBasic.MsgBoxStyle.OkOnly)
                             mblnERR_On = True
@@ -857,16 +857,16 @@ Public Class mFrmIB6201
     Private Function fncCSV_Write_Head() As Boolean
         Dim strData As String
 
-        Dim strRet As Boolean
+        Dim blnRet As Boolean
 
         strData = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "エラーリスト(" & gstrPGMID & ")" & vbCrLf
 
         ' ヘッダー書き込み
-        strRet = gobjCommDB.pfcCSV_Write_Item(gstrPGMID, False, strData)
+        blnRet = gobjCommDB.pfcCSV_Write_Item(gstrPGMID, False, strData)
 
-        If strRet Then
-            strRet = fncCSV_Write_Title()
-            If strRet Then
+        If blnRet Then
+            blnRet = fncCSV_Write_Title()
+            If blnRet Then
                 Return True
 
             Else
@@ -892,7 +892,7 @@ Public Class mFrmIB6201
     ''' </summary>
     Private Function fncCSV_Write_Title() As Boolean
         Dim strData As String
-        Dim strRet As Boolean
+        Dim blnRet As Boolean
 
         strData = ""
         With gudt帳票ヘッダー項目Data(1)
@@ -924,9 +924,9 @@ Public Class mFrmIB6201
             strData = strData & .mstrHeaderNm19 & ","
         End With
 
-        strRet = gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData)
+        blnRet = gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData)
 
-        If strRet Then
+        If blnRet Then
 
             Return True
 
@@ -947,7 +947,7 @@ Public Class mFrmIB6201
     Private Function fncCSV_Write_Item() As Boolean
         ' 明細書き込み
         Dim intI As Integer
-        Dim strRet As Boolean
+        Dim blnRet As Boolean
         Dim NewRow As DataRow
         Dim strData As String
 
@@ -958,7 +958,7 @@ Public Class mFrmIB6201
         CntFP.mcntFPintPbar(1) = 0
         CntFP.cntsubFP_Disp(6)
 
-        strRet = True
+        blnRet = True
 
 
         For intI = 0 To gdtbDATA.Rows.Count - 1
@@ -1020,7 +1020,7 @@ Public Class mFrmIB6201
 
 
             If Not FncCSV_Write(strData) Then
-                strRet = False
+                blnRet = False
                 GoTo CULC_END
             End If
 
@@ -1030,7 +1030,7 @@ Public Class mFrmIB6201
 NEX_I:
         Next
 
-        Return strRet
+        Return blnRet
 
 
 ' Leaving through CULC_END returns the default False.
@@ -1040,13 +1040,13 @@ CULC_END:
     End Function
 
     Private Function FncCSV_Write(ByVal strData As String) As Boolean
-        Dim strRet As Boolean
+        Dim blnRet As Boolean
 
-        strRet = True
+        blnRet = True
 
-        strRet = gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData)
+        blnRet = gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData)
 
-        If strRet Then
+        If blnRet Then
 
         Else
 
@@ -1059,7 +1059,7 @@ CULC_END:
             Return False
         End If
 
-        Return strRet
+        Return blnRet
 
     End Function
 
@@ -1296,11 +1296,11 @@ CULC_END:
         Dim blnNext As Boolean
         Dim aryData() As String
 
-        Dim mSr_READ As StreamReader
+        Dim Sr_READ As StreamReader
 
         blnNext = True
 
-        mSr_READ = New StreamReader(gstrReadFile, Encoding.Default)
+        Sr_READ = New StreamReader(gstrReadFile, Encoding.Default)
 
         gintOK_Co = 0
         gintNG_Co = 0
@@ -1323,9 +1323,9 @@ CULC_END:
 
         CntFP.cntsubFP_Disp(6)
 
-        Do While mSr_READ.Peek <> -1
+        Do While Sr_READ.Peek <> -1
 
-            strdata = mSr_READ.ReadLine()
+            strdata = Sr_READ.ReadLine()
 
             ' Quotes are removed, not parsed: a comma inside a quoted field still splits it into
             ' two fields.
@@ -1360,7 +1360,7 @@ CULC_END:
 
 
         Loop
-        mSr_READ.Close()
+        Sr_READ.Close()
 
         lblOK_Co.Text = Format(gintOK_Co, "#,##0")
         lblNG_Co.Text = Format(gintNG_Co, "#,##0")
@@ -1814,7 +1814,7 @@ CHACK_OK:
     ''' number not in the master, returns decSouData unchanged.
     ''' </summary>
     Private Function FncTaxSyori(ByVal intDate As Integer, ByVal intTaxNo As Integer, ByVal intTaxKubn As Integer, ByVal intHasu As Integer, ByVal blnIN As Boolean, ByVal decSouData As Decimal) As Decimal
-        Dim intRitu As Decimal
+        Dim decRitu As Decimal
 
         FncTaxSyori = decSouData
         If intTaxKubn <> 2 Then
@@ -1829,10 +1829,10 @@ CHACK_OK:
                     ' Rate 1 applies while the switch date is unset (0) or still after intDate;
                     ' from that date on, rate 2.
                     If .mintZDATE = 0 Or .mintZDATE > (intDate) Then
-                        intRitu = .mdecRITU1
+                        decRitu = .mdecRITU1
 
                     Else
-                        intRitu = .mdecRITU2
+                        decRitu = .mdecRITU2
 
                     End If
 
@@ -1846,7 +1846,7 @@ CHACK_OK:
                             .mdecTAXOutData = decSouData
                             .mintInType = intHasu
                             .mintInKeta = 0
-                            .mintTAX = intRitu
+                            .mintTAX = decRitu
 
                             Call .subTAXIN()
                         End With
@@ -1858,7 +1858,7 @@ CHACK_OK:
                             .mdecTAXInData = decSouData
                             .mintInType = intHasu
                             .mintInKeta = 0
-                            .mintTAX = intRitu
+                            .mintTAX = decRitu
 
                             Call .subTAXOut()
                         End With
@@ -2086,7 +2086,7 @@ CHACK_OK:
         aryCol = Split(mstrCommand, ",")
 
         Call subＣｏｍｍａｎｄ項目定義変換処理(aryCol)
-        If gudtCommandData(1).mstrConnand = "1" Then
+        If gudtCommandData(1).mstrCommand = "1" Then
             gblnAutoRun = True
         End If
 
@@ -2132,15 +2132,15 @@ CHACK_OK:
             End If
             Select Case intI
                 Case 0
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case 1
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case 2
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case 3
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case 4
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
             End Select
         Next
 
@@ -2217,14 +2217,14 @@ CHACK_OK:
     Private Sub SubDataTable_Tenpo()
 
         Dim pk(0) As DataColumn
-        Dim NewRow As DataColumn
+        Dim NewColumn As DataColumn
         ' Each master is keyed by CD so Rows.Find can look a code up directly.
         pk(0) = gdtbTenpo.Columns.Add("CD", GetType(Integer))
 
         gdtbTenpo.PrimaryKey = pk
 
-        NewRow = gdtbTenpo.Columns.Add("UPDATE", GetType(Boolean))
-        NewRow.DefaultValue = True
+        NewColumn = gdtbTenpo.Columns.Add("UPDATE", GetType(Boolean))
+        NewColumn.DefaultValue = True
 
 
         With gobjTenpo
@@ -2480,188 +2480,188 @@ DKWK:
     Private Sub SubDatatable_DATA()
 
         Dim pk(0) As DataColumn
-        Dim NewRow As DataColumn
+        Dim NewColumn As DataColumn
         ' LINE is the primary key; FncCSV後処理 finds each file line's row through it.
         pk(0) = gdtbDATA.Columns.Add("LINE", GetType(Integer))
-        NewRow = gdtbDATA.Columns("LINE")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns("LINE")
+        NewColumn.DefaultValue = 0
         gdtbDATA.PrimaryKey = pk
 
-        NewRow = gdtbDATA.Columns.Add("TENPO", GetType(Integer))
-        NewRow = gdtbDATA.Columns("TENPO")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("TENPO", GetType(Integer))
+        NewColumn = gdtbDATA.Columns("TENPO")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("JAN", GetType(Long))
-        NewRow = gdtbDATA.Columns("JAN")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("JAN", GetType(Long))
+        NewColumn = gdtbDATA.Columns("JAN")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("SYOHN", GetType(String))
-        NewRow = gdtbDATA.Columns("SYOHN")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("SYOHN", GetType(String))
+        NewColumn = gdtbDATA.Columns("SYOHN")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("IBDBNRI", GetType(String))
-        NewRow = gdtbDATA.Columns("IBDBNRI")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("IBDBNRI", GetType(String))
+        NewColumn = gdtbDATA.Columns("IBDBNRI")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("IBBUNRI", GetType(String))
-        NewRow = gdtbDATA.Columns("IBBUNRI")
-        NewRow.DefaultValue = 0
-
-
-        NewRow = gdtbDATA.Columns.Add("DBNRI", GetType(String))
-        NewRow = gdtbDATA.Columns("DBNRI")
-        NewRow.DefaultValue = 0
-
-        NewRow = gdtbDATA.Columns.Add("BUNRI", GetType(Integer))
-        NewRow = gdtbDATA.Columns("BUNRI")
-        NewRow.DefaultValue = 0
-
-        NewRow = gdtbDATA.Columns.Add("SIIRE", GetType(Integer))
-        NewRow = gdtbDATA.Columns("SIIRE")
-        NewRow.DefaultValue = 0
-
-        NewRow = gdtbDATA.Columns.Add("MAKER", GetType(Integer))
-        NewRow = gdtbDATA.Columns("MAKER")
-        NewRow.DefaultValue = 0
-
-        NewRow = gdtbDATA.Columns.Add("TAX", GetType(Integer))
-        NewRow = gdtbDATA.Columns("TAX")
-        NewRow.DefaultValue = 0
-
-        NewRow = gdtbDATA.Columns.Add("DATE1", GetType(Integer))
-        NewRow = gdtbDATA.Columns("DATE1")
-        NewRow.DefaultValue = 0
-
-        NewRow = gdtbDATA.Columns.Add("TIME1", GetType(Integer))
-        NewRow = gdtbDATA.Columns("TIME1")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("IBBUNRI", GetType(String))
+        NewColumn = gdtbDATA.Columns("IBBUNRI")
+        NewColumn.DefaultValue = 0
 
 
-        NewRow = gdtbDATA.Columns.Add("NM", GetType(String))
-        NewRow = gdtbDATA.Columns("NM")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("DBNRI", GetType(String))
+        NewColumn = gdtbDATA.Columns("DBNRI")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("NM1", GetType(String))
-        NewRow = gdtbDATA.Columns("NM1")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("BUNRI", GetType(Integer))
+        NewColumn = gdtbDATA.Columns("BUNRI")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("UKIN", GetType(Decimal))
-        NewRow = gdtbDATA.Columns("UKIN")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("SIIRE", GetType(Integer))
+        NewColumn = gdtbDATA.Columns("SIIRE")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("DKIN", GetType(Decimal))
-        NewRow = gdtbDATA.Columns("DKIN")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("MAKER", GetType(Integer))
+        NewColumn = gdtbDATA.Columns("MAKER")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("UKINS", GetType(Decimal))
-        NewRow = gdtbDATA.Columns("UKINS")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("TAX", GetType(Integer))
+        NewColumn = gdtbDATA.Columns("TAX")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("DKINS", GetType(Decimal))
-        NewRow = gdtbDATA.Columns("DKINS")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("DATE1", GetType(Integer))
+        NewColumn = gdtbDATA.Columns("DATE1")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("TANTO", GetType(String))
-        NewRow = gdtbDATA.Columns("TANTO")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("TIME1", GetType(Integer))
+        NewColumn = gdtbDATA.Columns("TIME1")
+        NewColumn.DefaultValue = 0
+
+
+        NewColumn = gdtbDATA.Columns.Add("NM", GetType(String))
+        NewColumn = gdtbDATA.Columns("NM")
+        NewColumn.DefaultValue = ""
+
+        NewColumn = gdtbDATA.Columns.Add("NM1", GetType(String))
+        NewColumn = gdtbDATA.Columns("NM1")
+        NewColumn.DefaultValue = ""
+
+        NewColumn = gdtbDATA.Columns.Add("UKIN", GetType(Decimal))
+        NewColumn = gdtbDATA.Columns("UKIN")
+        NewColumn.DefaultValue = 0
+
+        NewColumn = gdtbDATA.Columns.Add("DKIN", GetType(Decimal))
+        NewColumn = gdtbDATA.Columns("DKIN")
+        NewColumn.DefaultValue = 0
+
+        NewColumn = gdtbDATA.Columns.Add("UKINS", GetType(Decimal))
+        NewColumn = gdtbDATA.Columns("UKINS")
+        NewColumn.DefaultValue = 0
+
+        NewColumn = gdtbDATA.Columns.Add("DKINS", GetType(Decimal))
+        NewColumn = gdtbDATA.Columns("DKINS")
+        NewColumn.DefaultValue = 0
+
+        NewColumn = gdtbDATA.Columns.Add("TANTO", GetType(String))
+        NewColumn = gdtbDATA.Columns("TANTO")
+        NewColumn.DefaultValue = 0
 
         ' O marks a valid row; every other code is an error and is what the error list prints.
-        NewRow = gdtbDATA.Columns.Add("ERR", GetType(String))
-        NewRow = gdtbDATA.Columns("ERR")
-        NewRow.DefaultValue = "O"
+        NewColumn = gdtbDATA.Columns.Add("ERR", GetType(String))
+        NewColumn = gdtbDATA.Columns("ERR")
+        NewColumn.DefaultValue = "O"
 
-        NewRow = gdtbDATA.Columns.Add("ERRNAME", GetType(String))
-        NewRow = gdtbDATA.Columns("ERRNAME")
-        NewRow.DefaultValue = " "
+        NewColumn = gdtbDATA.Columns.Add("ERRNAME", GetType(String))
+        NewColumn = gdtbDATA.Columns("ERRNAME")
+        NewColumn.DefaultValue = " "
 
         '
-        NewRow = gdtbDATA.Columns.Add("UPDATE", GetType(Integer))
-        NewRow = gdtbDATA.Columns("UPDATE")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("UPDATE", GetType(Integer))
+        NewColumn = gdtbDATA.Columns("UPDATE")
+        NewColumn.DefaultValue = 0
 
-        NewRow = gdtbDATA.Columns.Add("UPTIME", GetType(Integer))
-        NewRow = gdtbDATA.Columns("UPTIME")
-        NewRow.DefaultValue = 0
+        NewColumn = gdtbDATA.Columns.Add("UPTIME", GetType(Integer))
+        NewColumn = gdtbDATA.Columns("UPTIME")
+        NewColumn.DefaultValue = 0
 
         ' False makes FncSYOHN_Write insert; True makes it update.
-        NewRow = gdtbDATA.Columns.Add("SYOHNUP", GetType(Boolean))
-        NewRow = gdtbDATA.Columns("SYOHNUP")
-        NewRow.DefaultValue = False
+        NewColumn = gdtbDATA.Columns.Add("SYOHNUP", GetType(Boolean))
+        NewColumn = gdtbDATA.Columns("SYOHNUP")
+        NewColumn.DefaultValue = False
 
 
         ' The z columns keep the raw field text for the error list and error file, even when it
         ' cannot be converted.
-        NewRow = gdtbDATA.Columns.Add("zTENPO", GetType(String))
-        NewRow = gdtbDATA.Columns("zTENPO")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zTENPO", GetType(String))
+        NewColumn = gdtbDATA.Columns("zTENPO")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("zJAN", GetType(String))
-        NewRow = gdtbDATA.Columns("zJAN")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zJAN", GetType(String))
+        NewColumn = gdtbDATA.Columns("zJAN")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("zSYOHN", GetType(String))
-        NewRow = gdtbDATA.Columns("zSYOHN")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zSYOHN", GetType(String))
+        NewColumn = gdtbDATA.Columns("zSYOHN")
+        NewColumn.DefaultValue = ""
 
         '
-        NewRow = gdtbDATA.Columns.Add("zIBDBNRI", GetType(String))
-        NewRow = gdtbDATA.Columns("zIBDBNRI")
-        NewRow.DefaultValue = ""
-        NewRow = gdtbDATA.Columns.Add("zIBBUNRI", GetType(String))
-        NewRow = gdtbDATA.Columns("zIBBUNRI")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zIBDBNRI", GetType(String))
+        NewColumn = gdtbDATA.Columns("zIBDBNRI")
+        NewColumn.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zIBBUNRI", GetType(String))
+        NewColumn = gdtbDATA.Columns("zIBBUNRI")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("zDBNRI", GetType(String))
-        NewRow = gdtbDATA.Columns("zDBNRI")
-        NewRow.DefaultValue = ""
-        NewRow = gdtbDATA.Columns.Add("zBUNRI", GetType(String))
-        NewRow = gdtbDATA.Columns("zBUNRI")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zDBNRI", GetType(String))
+        NewColumn = gdtbDATA.Columns("zDBNRI")
+        NewColumn.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zBUNRI", GetType(String))
+        NewColumn = gdtbDATA.Columns("zBUNRI")
+        NewColumn.DefaultValue = ""
 
 
-        NewRow = gdtbDATA.Columns.Add("zSIIRE", GetType(String))
-        NewRow = gdtbDATA.Columns("zSIIRE")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zSIIRE", GetType(String))
+        NewColumn = gdtbDATA.Columns("zSIIRE")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("zMAKER", GetType(String))
-        NewRow = gdtbDATA.Columns("zMAKER")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zMAKER", GetType(String))
+        NewColumn = gdtbDATA.Columns("zMAKER")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("zTAX", GetType(String))
-        NewRow = gdtbDATA.Columns("zTAX")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zTAX", GetType(String))
+        NewColumn = gdtbDATA.Columns("zTAX")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("zDATE1", GetType(String))
-        NewRow = gdtbDATA.Columns("zDATE1")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zDATE1", GetType(String))
+        NewColumn = gdtbDATA.Columns("zDATE1")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("zTIME1", GetType(String))
-        NewRow = gdtbDATA.Columns("zTIME1")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zTIME1", GetType(String))
+        NewColumn = gdtbDATA.Columns("zTIME1")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("zNM", GetType(String))
-        NewRow = gdtbDATA.Columns("zNM")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zNM", GetType(String))
+        NewColumn = gdtbDATA.Columns("zNM")
+        NewColumn.DefaultValue = ""
 
-        NewRow = gdtbDATA.Columns.Add("zNM1", GetType(String))
-        NewRow = gdtbDATA.Columns("zNM1")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zNM1", GetType(String))
+        NewColumn = gdtbDATA.Columns("zNM1")
+        NewColumn.DefaultValue = ""
         '
-        NewRow = gdtbDATA.Columns.Add("zUKIN", GetType(String))
-        NewRow = gdtbDATA.Columns("zUKIN")
-        NewRow.DefaultValue = ""
-        NewRow = gdtbDATA.Columns.Add("zDKIN", GetType(String))
-        NewRow = gdtbDATA.Columns("zDKIN")
-        NewRow.DefaultValue = ""
-        NewRow = gdtbDATA.Columns.Add("zUKINS", GetType(String))
-        NewRow = gdtbDATA.Columns("zUKINS")
-        NewRow.DefaultValue = ""
-        NewRow = gdtbDATA.Columns.Add("zDKINS", GetType(String))
-        NewRow = gdtbDATA.Columns("zDKINS")
-        NewRow.DefaultValue = ""
-        NewRow = gdtbDATA.Columns.Add("zTANTO", GetType(String))
-        NewRow = gdtbDATA.Columns("zTANTO")
-        NewRow.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zUKIN", GetType(String))
+        NewColumn = gdtbDATA.Columns("zUKIN")
+        NewColumn.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zDKIN", GetType(String))
+        NewColumn = gdtbDATA.Columns("zDKIN")
+        NewColumn.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zUKINS", GetType(String))
+        NewColumn = gdtbDATA.Columns("zUKINS")
+        NewColumn.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zDKINS", GetType(String))
+        NewColumn = gdtbDATA.Columns("zDKINS")
+        NewColumn.DefaultValue = ""
+        NewColumn = gdtbDATA.Columns.Add("zTANTO", GetType(String))
+        NewColumn = gdtbDATA.Columns("zTANTO")
+        NewColumn.DefaultValue = ""
 
 
     End Sub
@@ -2944,9 +2944,9 @@ DKWK:
 
 
         If System.IO.File.Exists(gstrNGFile) Then
-            lblERR_Nemo.Text = "エラーデーターがあります。確認してください。"
+            lblERR_Memo.Text = "エラーデーターがあります。確認してください。"
         Else
-            lblERR_Nemo.Text = ""
+            lblERR_Memo.Text = ""
         End If
 
         Fkey(1) = True
