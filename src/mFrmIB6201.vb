@@ -429,8 +429,8 @@ Public Class mFrmIB6201
         If e.KeyCode = Keys.ShiftKey Then
             CntFP.cntsubFP_Disp(2)
 
-        ElseIf e.KeyCode >= 112 And e.KeyCode <= 135 Then         'ファンクションキー処理用
-            CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
+        ElseIf e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24 Then         'ファンクションキー処理用
+            CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
 
             ''テキストボックス検索用
         ElseIf e.KeyCode = Keys.Home Then
@@ -1791,7 +1791,7 @@ CHACK_OK:
         FncByte_check = True    ' OK
 
         If intnumeric = 0 Then
-            intLen = Encoding.GetEncoding("Shift_JIS").GetByteCount(strData)
+            intLen = Shift_JIS.GetByteCount(strData)
 
             If intLen > intByte Then
                 FncByte_check = False
