@@ -767,7 +767,6 @@ Public Class mFrmIB6201
     ''' when all three succeed.
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
-        Dim strFileName As String
         Dim intMsgstatus As Integer
 
         With gobjCommDB
@@ -795,9 +794,6 @@ Public Class mFrmIB6201
 
         'ファイル選択処理
         gobjCommDB.pfcCSV_Write_Main()
-
-        '選択結果の詳細は、呼び出し側で処理
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
 
         'メッセージビットのみを返すパターン
         intMsgstatus = gobjCommDB.mintCSV_Write_Status
@@ -970,7 +966,7 @@ Public Class mFrmIB6201
                 GoTo NEX_I
             End If
 
-            strData = strData & Format(CDec(NewRow("LINE")), "#0") & ","
+            strData = strData & Format(NewRow("LINE"), "#0") & ","
             strData = strData & CStr(NewRow("ERRNAME")) & ","
 
             ' A code not listed here adds no field, so every later column shifts one place to the
@@ -1294,7 +1290,6 @@ CULC_END:
         Dim strdata As String
         Dim intI As Integer
         Dim blnNext As Boolean
-        Dim aryData() As String
 
         Dim Sr_READ As StreamReader
 
@@ -1330,8 +1325,6 @@ CULC_END:
             ' Quotes are removed, not parsed: a comma inside a quoted field still splits it into
             ' two fields.
             strdata = Replace(strdata, """", "")
-
-            aryData = Split(strdata, ",")
 
             intI = intI + 1
             If intI > 0 Then  '先頭行は項目名なので最初の行をスキップ
@@ -2686,12 +2679,7 @@ DKWK:
         gobjCommDB.pfcCSV_Write_Main()
 
         '選択結果の詳細は、呼び出し側で処理
-        Dim strFileName, strMsgName As String
         Dim intMsgCode As Integer
-
-
-        '選択結果の詳細は、呼び出し側で処理
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
 
         'メッセージビットのみを返すパターン
         intMsgCode = gobjCommDB.mintCSV_Write_Status
@@ -2860,10 +2848,10 @@ DKWK:
                 .mdecDKINS = CDec(ROW("DKINS"))
                 .mdecUKIN = CDec(ROW("UKIN"))
                 .mdecUKINS = CDec(ROW("UKINS"))
-                .mintBUMON = CDec(ROW("BUNRI"))
-                .mintSIIRE = CDec(ROW("SIIRE"))
-                .mintMAKER = CDec(ROW("MAKER"))
-                .mintURITAX = CDec(ROW("TAX"))
+                .mintBUMON = ROW("BUNRI")
+                .mintSIIRE = ROW("SIIRE")
+                .mintMAKER = ROW("MAKER")
+                .mintURITAX = ROW("TAX")
 
                 .mintTNMTNO = gintIni端末  '2010/12/16 Ｐ登録対応
                 .mstrPGMID = gstrPGMID

@@ -194,7 +194,7 @@ Public Class mFrmRptPrint
         For intI = 1 To mintPAGE_LINES
             If mintRow >= mlstRows.Count Then Exit For
             NewRow = mlstRows(mintRow)
-            strCol = New String() {Format(CDec(NewRow("LINE")), "#0"), CStr(NewRow("zTENPO")), CStr(NewRow("zJAN")),
+            strCol = New String() {Format(NewRow("LINE"), "#0"), CStr(NewRow("zTENPO")), CStr(NewRow("zJAN")),
                                    CStr(NewRow("zNM")), CStr(NewRow("ERRNAME")), fncERR内容(CStr(NewRow("ERR")))}
             subLine_Draw(g, intY, strCol)
             intY += mintLINE_H
